@@ -34,7 +34,7 @@ Public Class Form1
         ' The value name is the full path of game.exe, so the 16-bit colour flag applies only to
         ' that exact file. It is set before the game starts.
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers\", Application.StartupPath.ToString + "\game.exe", "~ 16BITCOLOR")
-		Process.Start(New ProcessStartInfo("game.exe"))
+		Process.Start(New ProcessStartInfo("game.exe", LanguageConfig))
 		Application.Exit()
 	End Sub
 End Class
