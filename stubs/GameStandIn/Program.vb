@@ -5,8 +5,8 @@
 Module Program
 
     Sub Main(ByVal args As String())
-        Dim config As String = ""
-        If File.Exists(Path.Combine("data", "config.txt")) Then config = File.ReadAllText(Path.Combine("data", "config.txt"))
+        Dim configPath As String = Path.Combine("data", "config.txt")
+        Dim config As String = If(File.Exists(configPath), File.ReadAllText(configPath), "")
         Dim name As String = Path.GetFileName(System.Reflection.Assembly.GetEntryAssembly().Location)
         File.AppendAllText("stand-in.log", name & vbTab & String.Join(" ", args) & vbTab & config & Environment.NewLine)
     End Sub
