@@ -39,28 +39,28 @@ Public Class Form1
         Select Case ComboBox1.SelectedIndex
             Case 0 'english
                 ' False overwrites any earlier config rather than appending to it.
-                My.Computer.FileSystem.WriteAllText(Application.StartupPath.ToString & "\data\config.txt", "-us -NoD3D", False)
+                My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\data\config.txt", "-us -NoD3D", False)
                 launchArgs = "-us -NoD3D -fullscreen -TextureSquareOnly"
             Case 1 'french
-                My.Computer.FileSystem.WriteAllText(Application.StartupPath.ToString & "\data\config.txt", "-fr -NoD3D", False)
+                My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\data\config.txt", "-fr -NoD3D", False)
                 launchArgs = "-fr -NoD3D -fullscreen -TextureSquareOnly"
             Case 2 'german
-                My.Computer.FileSystem.WriteAllText(Application.StartupPath.ToString & "\data\config.txt", "-gr -NoD3D", False)
+                My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\data\config.txt", "-gr -NoD3D", False)
                 launchArgs = "-gr -NoD3D -fullscreen -TextureSquareOnly"
             Case 3 'italian
-                My.Computer.FileSystem.WriteAllText(Application.StartupPath.ToString & "\data\config.txt", "-it -NoD3D", False)
+                My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\data\config.txt", "-it -NoD3D", False)
                 launchArgs = "-it -NoD3D -fullscreen -TextureSquareOnly"
             Case 4 'spanish
-                My.Computer.FileSystem.WriteAllText(Application.StartupPath.ToString & "\data\config.txt", "-sp -NoD3D", False)
+                My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\data\config.txt", "-sp -NoD3D", False)
                 launchArgs = "-sp -NoD3D -fullscreen -TextureSquareOnly"
             Case Else 'default to english
-                My.Computer.FileSystem.WriteAllText(Application.StartupPath.ToString & "\data\config.txt", "-us -NoD3D", False)
+                My.Computer.FileSystem.WriteAllText(Application.StartupPath & "\data\config.txt", "-us -NoD3D", False)
                 ' Only this branch passes an explicit width and height.
                 launchArgs = "-us -NoD3D -fullscreen -Width 1024 -Height 768 -TextureSquareOnly"
         End Select
 
         ' Force 16-bit colour mode for Moto (Windows 7)
-        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers\", Application.StartupPath.ToString & "\moto.exe", "~ 16BITCOLOR")
+        My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows NT\CurrentVersion\AppCompatFlags\Layers\", Application.StartupPath & "\moto.exe", "~ 16BITCOLOR")
 
         '// Start the program and close the form
         System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo("moto.exe", launchArgs))
